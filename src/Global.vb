@@ -73,7 +73,7 @@ Module Module1
             'Begin Update Code
             Dim client As New System.Net.WebClient()
             Randomize()
-            If Application.ProductVersion <> System.Text.ASCIIEncoding.ASCII.GetString(client.DownloadData("http://www.smsvendor.example/version.txt?" & Rnd())) Then
+            If Application.ProductVersion <> System.Text.ASCIIEncoding.ASCII.GetString(client.DownloadData(My.Settings.UpdateAddress & "/version.txt?" & Rnd())) Then
                 If System.IO.File.Exists(Application.LocalUserAppDataPath & "\setup.exe") And GlobalOptions.OnlyUpdateEXE = False Then
                     System.IO.File.Delete(Application.LocalUserAppDataPath & "\setup.exe")
                 End If
@@ -88,9 +88,9 @@ Module Module1
                 Form1.lblUpdate.Visible = True
                 Application.DoEvents()
                 If GlobalOptions.OnlyUpdateEXE = False Then
-                    client.DownloadFile("http://www.smsvendor.example/pc/setup.exe?" & Rnd(), Application.LocalUserAppDataPath & "\setup.exe")
+                    client.DownloadFile(My.Settings.UpdateAddress & "/pc/setup.exe?" & Rnd(), Application.LocalUserAppDataPath & "\setup.exe")
                 Else
-                    client.DownloadFile("http://www.smsvendor.example/pc/TorvaVan.exe?" & Rnd(), Application.LocalUserAppDataPath & "\TorvaVan.ex_")
+                    client.DownloadFile(My.Settings.UpdateAddress & "/pc/TorvaVan.exe?" & Rnd(), Application.LocalUserAppDataPath & "\TorvaVan.ex_")
                 End If
                 Form1.Cursor = Cursors.Arrow
                 Form1.lblUpdate.Text = "Please click 'Run Update', and click Next>> for each prompt until the update has completed."
@@ -122,7 +122,7 @@ Module Module1
             cfg = CreateObject("CDO.Configuration")
             fld = cfg.Fields
             With fld
-                .Item("http://schemas.microsoft.com/cdo/configuration/smtpserver") = "203.0.113.10"
+                .Item("http://schemas.microsoft.com/cdo/configuration/smtpserver") = My.Settings.SMTPServer
                 .Item("http://schemas.microsoft.com/cdo/configuration/sendusing") = 2
                 .Item("http://schemas.microsoft.com/cdo/configuration/smtpserverport") = 25
                 .Update()

@@ -3,6 +3,7 @@ Option Explicit On
 
 Imports System
 
+Namespace My.Resources
 
 '''<summary>
 '''  A strongly-typed resource class, for looking up localized strings, etc.
@@ -68,3 +69,5 @@ Friend Class Resources
         End Get
     End Property
 End Class
+
+End Namespace

@@ -543,7 +543,7 @@ Public Class clsServerConnection
             Try
                 tcpConnection = New Socket(AddressFamily.InterNetwork, SocketType.Stream, ProtocolType.Tcp)
 
-                tcpConnection.Connect(New IPEndPoint(Dns.Resolve("messaging.sms-service.example").AddressList(0), 30001))
+                tcpConnection.Connect(New IPEndPoint(Dns.Resolve(My.Settings.ServerAddress).AddressList(0), 30001))
 
             Catch ex As SocketException
                 MsgBox("Unable to connect")

@@ -68,7 +68,7 @@ Public Class frmFailedSMS
             Case 12
                 KWArrivalDateString = KWArrivalDateString & "Dec-"
         End Select
-        KWArrivalDateString = KWArrivalDateString & Day(KWArrivalDate) & " " & Format(Hour(KWArrivalDate), "00") & ":" & Format(Minute(KWArrivalDate), "00")
+        KWArrivalDateString = KWArrivalDateString & KWArrivalDate.Day & " " & Format(Hour(KWArrivalDate), "00") & ":" & Format(Minute(KWArrivalDate), "00")
 
         ' Fields go in this order: command, body, sender, arrival time, recipient, with a trailing
         ' "|".
