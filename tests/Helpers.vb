@@ -6,15 +6,62 @@ Public Class UiCollection
 End Class
 
 Public Module Helpers
-    ' The main window, made once as Global.main makes it.
+    ' The texts of the message boxes that AnswerDialogs answered.
+    Public ReadOnly Shown As New List(Of String)
+    Private answers As New Queue(Of Action(Of Form))
+
+    ' The main window, made once as Global.main makes it, with a dialog watcher on its thread.
     Public Function Main() As frmMain
         If MainForm Is Nothing Then
+            ' The test host does not read a config for the program, so its settings point here in memory.
+            Global.TorvaVan.My.MySettings.Default("ServerAddress") = "127.0.0.1"
+            Global.TorvaVan.My.MySettings.Default("SMTPServer") = "127.0.0.1"
             MainForm = New frmMain
             MainForm.Show()
+            Dim watcher As New System.Windows.Forms.Timer With {.Interval = 100}
+            AddHandler watcher.Tick, AddressOf AnswerDialogs
+            watcher.Start()
             Application.DoEvents()
         End If
         Return MainForm
     End Function
+
+    ' The accounts of stubs/SmsServer/accounts.csv, afresh, with the server listening.
+    Public Function LoggedIn(Optional ByVal number As String = "07700900001") As frmMain
+        Dim form As frmMain = Main()
+        If ServerConnection IsNot Nothing AndAlso ServerConnection.running Then
+            ServerConnection.running = False
+        End If
+        Server.Start(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "accounts.csv"))
+        ServerConnection = New clsServerConnection(number, "secret", False)
+        Return form
+    End Function
+
+    ' The next dialog that opens is answered by this action; an unexpected message box by its first button.
+    Public Sub Answer(ByVal action As Action(Of Form))
+        answers.Enqueue(action)
+    End Sub
+
+    Public Function Click(ByVal buttonText As String) As Action(Of Form)
+        Return Sub(f) Buttons(f).First(Function(b) b.Text.Replace("&", "") = buttonText).PerformClick()
+    End Function
+
+    Private Function Buttons(ByVal f As Control) As IEnumerable(Of Button)
+        Return f.Controls.OfType(Of Button).Concat(f.Controls.Cast(Of Control).SelectMany(Function(c) Buttons(c)))
+    End Function
+
+    Private Sub AnswerDialogs(ByVal sender As Object, ByVal e As EventArgs)
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If f Is MainForm OrElse Not f.Visible OrElse f Is MainForm.LongWaitForm OrElse TypeOf f Is frmFailedSMS Then Continue For
+            Dim text = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            If text IsNot Nothing Then Shown.Add(CStr(text.GetValue(f)))
+            If answers.Count > 0 Then
+                answers.Dequeue()(f)
+            ElseIf text IsNot Nothing Then
+                Buttons(f).First().PerformClick()
+            End If
+        Next
+    End Sub
 
     ' Pumps the window's messages until the condition holds, failing after ten seconds.
     Public Sub WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal what As String = "condition")
