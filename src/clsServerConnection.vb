@@ -472,6 +472,7 @@ Public Class clsServerConnection
 
         SendQueue.Add(tmp)
         SendWaiter.Set()
+        Return True
     End Function
 
     Private Sub SendThreadLoop()

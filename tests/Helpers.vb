@@ -26,20 +26,63 @@ Public Module Helpers
         Return MainForm
     End Function
 
-    ' The accounts of stubs/SmsServer/accounts.csv, afresh, with the server listening.
-    Public Function LoggedIn(Optional ByVal number As String = "07700900001") As frmMain
+    ' The window logged in to the server stand-in (accounts from stubs/SmsServer/accounts.csv) as one
+    ' user's session for all the tests.
+    Public Function LoggedIn() As frmMain
         Dim form As frmMain = Main()
-        If ServerConnection IsNot Nothing AndAlso ServerConnection.running Then
-            ServerConnection.running = False
+        answers.Clear()
+        If ServerConnection Is Nothing OrElse Not ServerConnection.running Then
+            StartServer()
+            ServerConnection = New clsServerConnection("07700900001", "secret", False)
         End If
-        Server.Start(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "accounts.csv"))
-        ServerConnection = New clsServerConnection(number, "secret", False)
+        form.EnableComponents = True
         Return form
     End Function
+
+    Public Sub StartServer()
+        If Server.Accounts.Count = 0 Then Server.Start(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "accounts.csv"))
+    End Sub
+
+    Public ReadOnly Property MyAccount() As Account
+        Get
+            Return Server.Accounts("07700900001")
+        End Get
+    End Property
+
+    ' Runs another login beside the shared session, then puts the session back as it was.
+    Public Sub BesideSession(ByVal test As Action)
+        LoggedIn()
+        Dim connection As clsServerConnection = ServerConnection
+        Try
+            test()
+        Finally
+            ServerConnection = connection
+            MobileNumber = "07700900001"
+            Password = "secret"
+            MainForm.EnableComponents = True
+        End Try
+    End Sub
 
     ' The next dialog that opens is answered by this action; an unexpected message box by its first button.
     Public Sub Answer(ByVal action As Action(Of Form))
         answers.Enqueue(action)
+    End Sub
+
+    ' Types the text into the dialog's first text box and clicks OK.
+    Public Function Type(ByVal text As String) As Action(Of Form)
+        Return Sub(f)
+                   TextBoxes(f).First().Text = text
+                   Click("OK")(f)
+               End Sub
+    End Function
+
+    Private Function TextBoxes(ByVal f As Control) As IEnumerable(Of TextBox)
+        Return f.Controls.OfType(Of TextBox).Concat(f.Controls.Cast(Of Control).SelectMany(Function(c) TextBoxes(c)))
+    End Function
+
+    ' A user's click on a control (a grid's click on its current cell).
+    Public Sub UserClick(ByVal c As Control)
+        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, New Object() {EventArgs.Empty})
     End Sub
 
     Public Function Click(ByVal buttonText As String) As Action(Of Form)

@@ -2,27 +2,32 @@
 Public Class LoginTests
     <Fact>
     Public Sub GoodLoginEnablesComponentsAndShowsCredit()
-        Dim form As frmMain = LoggedIn()
-        Assert.True(ServerConnection.running)
-        Assert.True(form.tbLeftToolbar.Enabled)
-        Assert.Equal("Connected.", form.statProgramStatus.Text)
-        Assert.Equal("Account Credit: " & ChrW(163) & "20.00", form.lblCreditLeft.Text)
-        Assert.True(EnableConcat)
-        Assert.True(ReplyServiceEnabled)
+        BesideSession(
+            Sub()
+                MainForm.EnableComponents = False
+                Dim other As New clsServerConnection("07700900004", "secret", False)
+                Assert.True(other.running)
+                Assert.True(MainForm.tbLeftToolbar.Enabled)
+                Assert.Equal("Connected.", MainForm.statProgramStatus.Text)
+                Assert.Equal("Account Credit: " & ChrW(163) & "20.00", MainForm.lblCreditLeft.Text)
+                Assert.True(EnableConcat)
+                Assert.True(ReplyServiceEnabled)
+            End Sub)
     End Sub
 
     <Fact>
     Public Sub WrongPasswordAndSuspendedAccountAreRefused()
-        Dim form As frmMain = Main()
-        Server.Start(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "accounts.csv"))
-        Shown.Clear()
-        Answer(Click("Cancel"))
-        Dim wrong As New clsServerConnection("07700900001", "wrong", False)
-        Assert.False(wrong.running)
-        Assert.Contains("Invalid Username/Password", Shown)
-        Dim suspended As New clsServerConnection("07700900003", "secret", False)
-        Assert.False(suspended.running)
-        Assert.Contains("Account Suspended.", Shown)
-        Assert.False(form.tbLeftToolbar.Enabled)
+        BesideSession(
+            Sub()
+                Shown.Clear()
+                Answer(Click("Cancel"))
+                Dim wrong As New clsServerConnection("07700900001", "wrong", False)
+                Assert.False(wrong.running)
+                Assert.Contains("Invalid Username/Password", Shown)
+                Dim suspended As New clsServerConnection("07700900003", "secret", False)
+                Assert.False(suspended.running)
+                Assert.Contains("Account Suspended.", Shown)
+                Assert.False(MainForm.tbLeftToolbar.Enabled)
+            End Sub)
     End Sub
 End Class

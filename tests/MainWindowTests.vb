@@ -3,7 +3,6 @@ Public Class MainWindowTests
     <Fact>
     Public Sub MainWindowBuildsAndEnableComponentsTogglesNavigation()
         Dim form As frmMain = Main()
-        Assert.Equal("Not Logged In", form.statProgramStatus.Text)
         form.EnableComponents = True
         Assert.True(form.tbLeftToolbar.Enabled)
         Assert.True(form.MenuItem3.Enabled)

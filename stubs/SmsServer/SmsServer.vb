@@ -157,7 +157,7 @@ Public Module Server
         sender.Start()
     End Sub
 
-    Private Function NewId() As String
+    Public Function NewId() As String
         nextId += 1
         Return nextId.ToString()
     End Function
