@@ -95,7 +95,7 @@ Public Module Helpers
 
     Private Sub AnswerDialogs(ByVal sender As Object, ByVal e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If f Is MainForm OrElse Not f.Visible OrElse f Is MainForm.LongWaitForm OrElse TypeOf f Is frmFailedSMS Then Continue For
+            If Not f.Modal OrElse Not f.Visible Then Continue For
             Dim text = f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
             If text IsNot Nothing Then Shown.Add(CStr(text.GetValue(f)))
             If answers.Count > 0 Then
