@@ -329,4 +329,23 @@ Partial Public Class frmMain
         sysTrayIcon.ShowBalloonTip(5000, "TorvaVan", "A new SMS has arrived.", ToolTipIcon.Info)
     End Sub
 
+    Private Sub mnuAddCredit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAddCredit.Click, cmdAddCredit.LinkClicked
+        ShowPage(tabCredit)
+        wbAddCredit.Stop()
+        wbAddCredit.Navigate("http://www.sms-service.example/login.asp?MobileNumber=" & MobileNumber & "&Password=" & Password & "&target=/addcredit.asp", 1, "_blank", New Object, New Object)
+    End Sub
+
+    ' Comments, bug reports and support requests are mailed where the program's error reports go.
+    Private Sub mnuComments_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuComments.Click, mnuReportBug.Click, cmdGetSupport.LinkClicked
+        Dim subject As String = "Comments and Suggestions"
+        If sender Is mnuReportBug Then
+            subject = "Bug Report"
+        ElseIf sender Is cmdGetSupport Then
+            subject = "Support Request"
+        End If
+        Dim text As String = InputBox("Please type your " & LCase(subject) & ":", subject)
+        If text = "" Then Return
+        SendEmail("reports@sms-service.example", "reports@sms-service.example", "Desktop Messenger " & subject, "Mobile Number: " & MobileNumber & vbNewLine & vbNewLine & text, False)
+    End Sub
+
 End Class

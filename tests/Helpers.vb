@@ -49,6 +49,30 @@ Public Module Helpers
         End Get
     End Property
 
+    ' What Python's smtpd debugging server on 127.0.0.1:25 has printed of the mails it got.
+    Private smtpOutput As Text.StringBuilder
+
+    Public Function MailReceived() As String
+        If smtpOutput Is Nothing Then
+            smtpOutput = New Text.StringBuilder
+            Dim smtpd As New Process With {.StartInfo = New ProcessStartInfo("python3", "-u -W ignore -m smtpd -n -c DebuggingServer 127.0.0.1:25") With {.UseShellExecute = False, .RedirectStandardOutput = True}}
+            AddHandler smtpd.OutputDataReceived, Sub(o, e) SyncLockAppend(e.Data)
+            smtpd.Start()
+            smtpd.BeginOutputReadLine()
+            AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() smtpd.Kill()
+            Thread.Sleep(1000)
+        End If
+        SyncLock smtpOutput
+            Return smtpOutput.ToString()
+        End SyncLock
+    End Function
+
+    Private Sub SyncLockAppend(ByVal line As String)
+        SyncLock smtpOutput
+            smtpOutput.AppendLine(line)
+        End SyncLock
+    End Sub
+
     ' Runs another login beside the shared session, then puts the session back as it was.
     Public Sub BesideSession(ByVal test As Action)
         LoggedIn()
