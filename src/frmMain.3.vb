@@ -97,8 +97,9 @@ Partial Public Class frmMain
         If lstPhoneBookGroups.SelectedIndex < 1 Then
             lstContacts2.Rows.Count = 1
         ElseIf lstfPhoneBookGroupIDs(lstPhoneBookGroups.SelectedIndex) >= 0 Then
-            ServerConnection.SendLine(CommsEnum(_CommsEnum.RequestData) & "|" & CommsEnum(_CommsEnum.PhoneBookList) & "|" & lstfPhoneBookGroupIDs(lstPhoneBookGroups.SelectedIndex) & "|")
-            tmrLongWait.Enabled = True
+            Request(CommsEnum(_CommsEnum.RequestData) & "|" & CommsEnum(_CommsEnum.PhoneBookList) & "|" & lstfPhoneBookGroupIDs(lstPhoneBookGroups.SelectedIndex) & "|")
+        Else
+            ReadODBCPhonebook(-lstfPhoneBookGroupIDs(lstPhoneBookGroups.SelectedIndex) - 1)
         End If
     End Sub
 
@@ -346,6 +347,41 @@ Partial Public Class frmMain
         Dim text As String = InputBox("Please type your " & LCase(subject) & ":", subject)
         If text = "" Then Return
         SendEmail("reports@sms-service.example", "reports@sms-service.example", "Desktop Messenger " & subject, "Mobile Number: " & MobileNumber & vbNewLine & vbNewLine & text, False)
+    End Sub
+
+    Private Sub mnuODBC_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuODBC.Click
+        Dim odbc As New frmODBC
+        odbc.ShowDialog(Me)
+    End Sub
+
+    ' Lists the contacts of ODBC phonebook x as unticked recipients, as server entries are.
+    Private Sub ReadODBCPhonebook(ByVal x As Integer)
+        Dim book As clsODBCPhonebook = ODBCPhonebookArray.ODBCPhonebookArray(x)
+        Dim connection As IDbConnection
+        lstContacts2.Rows.Count = 1
+        If book.intConnType = clsODBCPhonebook.enumConnType.AccessFile Then
+            connection = New OleDbConnection("Provider=Microsoft.Jet.OLEDB.4.0;Data Source=" & book.strODBCSource & ";User Id=" & book.strUsername & ";Password=" & book.strPassword)
+        Else
+            connection = New Odbc.OdbcConnection("DSN=" & book.strODBCSource & ";UID=" & book.strUsername & ";PWD=" & book.strPassword)
+        End If
+        Try
+            connection.Open()
+            Dim command As IDbCommand = connection.CreateCommand()
+            command.CommandText = book.strSQLQuery
+            Using reader As IDataReader = command.ExecuteReader()
+                While reader.Read()
+                    Dim newRow As C1.Win.C1FlexGrid.Row = lstContacts2.Rows.Add()
+                    newRow(1) = reader(book.strRecNameField) & ""
+                    newRow(2) = reader(book.strMobNumField) & ""
+                    lstContacts2.GetCellRange(newRow.Index, 0).Checkbox = C1.Win.C1FlexGrid.CheckEnum.Unchecked
+                End While
+            End Using
+        Catch ex As Exception
+            MsgBox("The ODBC Phonebook " & book.strPhonebookName & " could not be read:" & vbNewLine & ex.Message, MsgBoxStyle.Exclamation, "ODBC Phonebook")
+        Finally
+            connection.Close()
+        End Try
+        lstContacts2.Enabled = True
     End Sub
 
 End Class
