@@ -30,4 +30,13 @@ Public Class LoginTests
                 Assert.False(MainForm.tbLeftToolbar.Enabled)
             End Sub)
     End Sub
+
+    <Fact>
+    Public Sub ExitLogsOffAndEndsTheProgram()
+        StartServer()
+        Dim program As Process = Process.Start(New ProcessStartInfo("mono", IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "LogOff.exe")) With {.UseShellExecute = False})
+        Assert.True(program.WaitForExit(20000))
+        Assert.Equal(0, program.ExitCode)
+        Assert.Empty(Server.Accounts("07700900005").Sessions)
+    End Sub
 End Class
