@@ -73,6 +73,19 @@ Public Module Helpers
         End SyncLock
     End Sub
 
+    ' A new group of these entries on the server, in the shared session's account.
+    Public Function NewGroup(ByVal ParamArray entries As Entry()) As Group
+        Dim g As New Group With {.Id = Server.NewId(), .Name = "Group" & Server.NewId()}
+        For Each e As Entry In entries
+            e.Id = Server.NewId()
+            g.Entries.Add(e)
+        Next
+        SyncLock Server.Lock
+            MyAccount.Groups.Add(g)
+        End SyncLock
+        Return g
+    End Function
+
     ' Runs another login beside the shared session, then puts the session back as it was.
     Public Sub BesideSession(ByVal test As Action)
         LoggedIn()

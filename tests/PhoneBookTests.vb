@@ -2,11 +2,7 @@
 Public Class PhoneBookTests
     ' A new group with one entry on the server, shown on the Phone Book page.
     Private Function Friends(ByVal form As frmMain) As Group
-        Dim g As New Group With {.Id = Server.NewId(), .Name = "Friends" & Server.NewId()}
-        g.Entries.Add(New Entry With {.Id = Server.NewId(), .Name = "Ann", .Number = "07700900111", .Personalisation = "Annie"})
-        SyncLock Server.Lock
-            MyAccount.Groups.Add(g)
-        End SyncLock
+        Dim g As Group = NewGroup(New Entry With {.Name = "Ann", .Number = "07700900111", .Personalisation = "Annie"})
         form.mnuPhonebook.PerformClick()
         WaitFor(Function() form.pbfPhoneBookGroup.Items.Contains(g.Name), "groups")
         form.pbfPhoneBookGroup.SelectedIndex = form.pbfPhoneBookGroup.Items.IndexOf(g.Name)

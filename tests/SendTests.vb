@@ -3,13 +3,7 @@ Public Class SendTests
     ' A new group of these entries (name, number) on the server, chosen on the Send SMS page.
     Private Function SendPage(ByVal ParamArray entries As String()) As frmMain
         Dim form As frmMain = LoggedIn()
-        Dim g As New Group With {.Id = Server.NewId(), .Name = "Send" & Server.NewId()}
-        For i As Integer = 0 To entries.Length - 1 Step 2
-            g.Entries.Add(New Entry With {.Id = Server.NewId(), .Name = entries(i), .Number = entries(i + 1), .Personalisation = ""})
-        Next
-        SyncLock Server.Lock
-            MyAccount.Groups.Add(g)
-        End SyncLock
+        Dim g As Group = NewGroup(Enumerable.Range(0, entries.Length \ 2).Select(Function(i) New Entry With {.Name = entries(2 * i), .Number = entries(2 * i + 1), .Personalisation = ""}).ToArray())
         form.mnuSendSMS.PerformClick()
         WaitFor(Function() form.lstPhoneBookGroups.Items.Contains(g.Name), "groups")
         form.lstPhoneBookGroups.SelectedIndex = form.lstPhoneBookGroups.Items.IndexOf(g.Name)
