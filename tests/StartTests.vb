@@ -40,6 +40,29 @@ Public Class StartTests
         Return splash
     End Function
 
+    ' Starts TorvaVan.exe as a user does, from a run folder whose config is stubs/local.config pointed at
+    ' this update server, serving the program's own version; its main window is one more top-level X window.
+    <Fact>
+    Public Sub SameVersionOpensMainWindow()
+        Dim bin As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim run As String = IO.Path.Combine(IO.Path.GetTempPath(), "torvavan-start")
+        IO.Directory.CreateDirectory(run)
+        For Each file As String In IO.Directory.GetFiles(bin, "*.dll").Append(IO.Path.Combine(bin, "TorvaVan.exe"))
+            IO.File.Copy(file, IO.Path.Combine(run, IO.Path.GetFileName(file)), True)
+        Next
+        IO.File.WriteAllText(IO.Path.Combine(run, "TorvaVan.exe.config"), IO.File.ReadAllText(IO.Path.Combine(bin, "../../../../stubs/local.config")).Replace("8031", "8032"))
+        IO.File.WriteAllText(IO.Path.Combine(folder, "version.txt"), FileVersionInfo.GetVersionInfo(IO.Path.Combine(run, "TorvaVan.exe")).ProductVersion)
+        Dim mainWindows As Func(Of Integer) = Function() Process.Start(New ProcessStartInfo("xwininfo", "-root -children") With {.UseShellExecute = False, .RedirectStandardOutput = True}).StandardOutput.ReadToEnd().Split(vbLf).Count(Function(line) line.Contains("""TorvaVan - Bulk SMS Services"""))
+        Dim before As Integer = mainWindows()
+        Dim program As Process = Process.Start(New ProcessStartInfo("mono", IO.Path.Combine(run, "TorvaVan.exe")) With {.UseShellExecute = False})
+        Try
+            WaitFor(Function() mainWindows() > before, "the program's main window")
+            Assert.False(program.HasExited)
+        Finally
+            program.Kill()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub OtherVersionDownloadsSetupAndOffersRunUpdate()
         IO.File.Delete(Application.LocalUserAppDataPath & "\setup.exe")
