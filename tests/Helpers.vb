@@ -73,6 +73,13 @@ Public Module Helpers
         End SyncLock
     End Sub
 
+    ' The messages that the session's account sent to a number, read under the server's lock.
+    Public Function SentTo(ByVal number As String) As IEnumerable(Of Message)
+        SyncLock Server.Lock
+            Return MyAccount.Sent.Where(Function(m) m.Number = number).ToList()
+        End SyncLock
+    End Function
+
     ' A new group of these entries on the server, in the shared session's account.
     Public Function NewGroup(ByVal ParamArray entries As Entry()) As Group
         Dim g As New Group With {.Id = Server.NewId(), .Name = "Group" & Server.NewId()}

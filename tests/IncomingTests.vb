@@ -32,7 +32,7 @@ Public Class IncomingTests
         Dim reply As String = "Answer " & Server.NewId()
         Answer(Type(reply))
         form.cmdReply.PerformClick()
-        WaitFor(Function() MyAccount.Sent.Any(Function(m) m.Text = reply AndAlso m.Number = "07700900001"), "the reply on the server")
+        WaitFor(Function() SentTo("07700900001").Any(Function(m) m.Text = reply), "the reply on the server")
 
         form.lstIncomingSMS.Row = row
         form.cmdDeleteIncomingItem.PerformClick()

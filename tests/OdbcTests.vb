@@ -57,7 +57,7 @@ Public Class OdbcTests
         form.txtMessage.Text = "Club night"
         form.cmdSelectAll.PerformClick()
         form.cmdSend.PerformClick()
-        WaitFor(Function() MyAccount.Sent.Any(Function(m) m.Number = "07700900992" AndAlso m.Text = "Club night"), "the message on the server")
+        WaitFor(Function() SentTo("07700900992").Any(Function(m) m.Text = "Club night"), "the message on the server")
 
         Shown.Clear()
         form.lstPhoneBookGroups.SelectedIndex = form.lstPhoneBookGroups.Items.IndexOf("Club1 {ODBC}")

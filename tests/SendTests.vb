@@ -12,12 +12,6 @@ Public Class SendTests
         Return form
     End Function
 
-    Private Function SentTo(ByVal number As String) As IEnumerable(Of Message)
-        SyncLock Server.Lock
-            Return MyAccount.Sent.Where(Function(m) m.Number = number).ToList()
-        End SyncLock
-    End Function
-
     <Fact>
     Public Sub PersonalisedMessageReachesServerOnceForEachTickedEntry()
         Dim form As frmMain = SendPage("Eve", "07700900601", "Fay", "07700900602", "Gus", "07700900603")
