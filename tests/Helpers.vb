@@ -150,6 +150,12 @@ Public Module Helpers
         Next
     End Sub
 
+    ' Waits until the window's state from a server answer holds and that answer is handled in full: the
+    ' receive thread shows "Done." before it handles an answer and "Done" after.
+    Public Sub WaitForAnswer(ByVal condition As Func(Of Boolean), ByVal what As String)
+        WaitFor(Function() condition() AndAlso MainForm.statProgramStatus.Text = "Done", what)
+    End Sub
+
     ' Pumps the window's messages until the condition holds, failing after ten seconds.
     Public Sub WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal what As String = "condition")
         Dim until As Date = Now.AddSeconds(10)

@@ -15,12 +15,12 @@ Public Class IncomingTests
         WaitFor(Function() form.groupFilterDeliverys.Enabled, "the incoming list")
         Dim text As String = "To myself " & Server.NewId()
         ServerConnection.SendLine("16|" & text & "|me|" & Now.ToString("yyyy-MMM-d HH:mm", Globalization.CultureInfo.InvariantCulture) & "|07700900001|")
-        WaitFor(Function() form.lstIncomingSMS.Rows.Count > 1 AndAlso form.lstIncomingSMS(1, 2) = text, "the new message at the top")
+        WaitForAnswer(Function() form.lstIncomingSMS.Rows.Count > 1 AndAlso form.lstIncomingSMS(1, 2) = text, "the new message at the top")
         WaitFor(Function() noticed, "the notice")
         Assert.Same(form.lstIncomingSMS.Styles.Frozen, form.lstIncomingSMS.Rows(1).Style)
 
         form.cmdRefreshIncomingList.PerformClick()
-        WaitFor(Function() Enumerable.Range(1, form.lstIncomingSMS.Rows.Count - 1).Any(Function(r) form.lstIncomingSMS(r, 2) = text), "the message after Refresh")
+        WaitForAnswer(Function() Enumerable.Range(1, form.lstIncomingSMS.Rows.Count - 1).Any(Function(r) form.lstIncomingSMS(r, 2) = text), "the message after Refresh")
         Dim row As Integer = Enumerable.Range(1, form.lstIncomingSMS.Rows.Count - 1).First(Function(r) form.lstIncomingSMS(r, 2) = text)
         Assert.Equal("07700900001", form.lstIncomingSMS(row, 1))
 

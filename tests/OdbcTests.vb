@@ -46,7 +46,7 @@ Public Class OdbcTests
         form.mnuSendSMS.PerformClick()
 
         Define(form, "SELECT fullname, mobile FROM people ORDER BY fullname", "SELECT nothing FROM nowhere")
-        WaitFor(Function() form.lstPhoneBookGroups.Items.Contains("Club1 {ODBC}"), "the ODBC phonebooks in the list")
+        WaitForAnswer(Function() form.lstPhoneBookGroups.Items.Contains("Club1 {ODBC}"), "the ODBC phonebooks in the list")
         Assert.True(IO.File.Exists(Application.LocalUserAppDataPath & "\odbc001.xml"))
 
         form.lstPhoneBookGroups.SelectedIndex = form.lstPhoneBookGroups.Items.IndexOf("Club0 {ODBC}")

@@ -4,9 +4,9 @@ Public Class PhoneBookTests
     Private Function Friends(ByVal form As frmMain) As Group
         Dim g As Group = NewGroup(New Entry With {.Name = "Ann", .Number = "07700900111", .Personalisation = "Annie"})
         form.mnuPhonebook.PerformClick()
-        WaitFor(Function() form.pbfPhoneBookGroup.Items.Contains(g.Name), "groups")
+        WaitForAnswer(Function() form.pbfPhoneBookGroup.Items.Contains(g.Name), "groups")
         form.pbfPhoneBookGroup.SelectedIndex = form.pbfPhoneBookGroup.Items.IndexOf(g.Name)
-        WaitFor(Function() form.lstContacts.Rows.Count = 2 AndAlso form.lstContacts.Enabled, "entries")
+        WaitForAnswer(Function() form.lstContacts.Rows.Count = 2 AndAlso form.lstContacts.Enabled, "entries")
         Return g
     End Function
 
@@ -48,12 +48,12 @@ Public Class PhoneBookTests
         Friends(form)
         Answer(Type("Family"))
         form.cmdADDPHONEBOOKGROUP.PerformClick()
-        WaitFor(Function() form.pbfPhoneBookGroup.Text = "Family", "added group")
+        WaitForAnswer(Function() form.pbfPhoneBookGroup.Text = "Family", "added group")
         Dim count As Integer = form.pbfPhoneBookGroup.Items.Count
         Assert.Equal("Family", MyAccount.Groups.Last().Name)
         Answer(Click("Yes"))
         form.cmdDELETEPHONEBOOKGROUP.PerformClick()
-        WaitFor(Function() form.pbfPhoneBookGroup.Items.Count = count - 1, "deleted group")
+        WaitForAnswer(Function() form.pbfPhoneBookGroup.Items.Count = count - 1, "deleted group")
         Assert.DoesNotContain("Family", MyAccount.Groups.Select(Function(x) x.Name))
     End Sub
 
@@ -65,7 +65,7 @@ Public Class PhoneBookTests
         IO.File.WriteAllLines(source, {"Cat,07700900444,Kitty", """Dan"",07700900555,"})
         Answer(Click("Upload"))
         form.UploadCSV(source)
-        WaitFor(Function() form.lstContacts.Rows.Count = 4, "uploaded entries")
+        WaitForAnswer(Function() form.lstContacts.Rows.Count = 4, "uploaded entries")
         Assert.Equal({"Ann", "Cat", "Dan"}, g.Entries.Select(Function(x) x.Name))
         Dim exported As String = IO.Path.GetTempFileName()
         form.ExportPhonebook(exported)

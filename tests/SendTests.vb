@@ -5,9 +5,9 @@ Public Class SendTests
         Dim form As frmMain = LoggedIn()
         Dim g As Group = NewGroup(Enumerable.Range(0, entries.Length \ 2).Select(Function(i) New Entry With {.Name = entries(2 * i), .Number = entries(2 * i + 1), .Personalisation = ""}).ToArray())
         form.mnuSendSMS.PerformClick()
-        WaitFor(Function() form.lstPhoneBookGroups.Items.Contains(g.Name), "groups")
+        WaitForAnswer(Function() form.lstPhoneBookGroups.Items.Contains(g.Name), "groups")
         form.lstPhoneBookGroups.SelectedIndex = form.lstPhoneBookGroups.Items.IndexOf(g.Name)
-        WaitFor(Function() form.lstContacts2.Rows.Count = 1 + entries.Length \ 2, "recipients")
+        WaitForAnswer(Function() form.lstContacts2.Rows.Count = 1 + entries.Length \ 2, "recipients")
         form.dattimSendAfter.Value = Now
         Return form
     End Function
@@ -41,9 +41,11 @@ Public Class SendTests
         form.mnuDeliveryReports.PerformClick()
         form.txtFilterSentOn.Value = Now
         form.txtFilterSentTo.Text = "900701"
-        form.cmdReload.PerformClick()
-        Assert.False(form.groupFilterDeliverys.Enabled)
-        WaitFor(Function() form.lstDeliveryReports.Rows.Count = 2, "the sent message")
+        SyncLock Server.Lock ' no answer before the filter is seen disabled
+            form.cmdReload.PerformClick()
+            Assert.False(form.groupFilterDeliverys.Enabled)
+        End SyncLock
+        WaitForAnswer(Function() form.lstDeliveryReports.Rows.Count = 2, "the sent message")
         Assert.Equal("Seen", form.lstDeliveryReports(1, 3))
         Assert.Equal("07700900701", form.lstDeliveryReports(1, 2))
         WaitFor(Function() form.lstDeliveryReports(1, 4) = "Delivered", "delivered status")
@@ -57,8 +59,7 @@ Public Class SendTests
         form.txtMessage.Text = "Bad"
         form.cmdSelectAll.PerformClick()
         form.cmdSend.PerformClick()
-        WaitFor(Function() FailedSMSForm.lstFailedSMSs.Rows.Count = 2, "the failed message")
-        Assert.Equal("Failed SMS(1)", form.cmdFailedSMS.Text)
+        WaitFor(Function() form.cmdFailedSMS.Text = "Failed SMS(1)", "the failed message")
         form.cmdFailedSMS.PerformClick()
         FailedSMSForm.lstFailedSMSs.Row = 1
         Assert.Equal("12345", FailedSMSForm.txtRecipientNumber.Text)
