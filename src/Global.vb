@@ -74,8 +74,8 @@ Module Module1
             Dim client As New System.Net.WebClient()
             Randomize()
             If Application.ProductVersion <> System.Text.ASCIIEncoding.ASCII.GetString(client.DownloadData(My.Settings.UpdateAddress & "/version.txt?" & Rnd())) Then
-                If System.IO.File.Exists(Application.LocalUserAppDataPath & "\setup.exe") And GlobalOptions.OnlyUpdateEXE = False Then
-                    System.IO.File.Delete(Application.LocalUserAppDataPath & "\setup.exe")
+                If System.IO.File.Exists(System.IO.Path.Combine(Application.LocalUserAppDataPath, "setup.exe")) And GlobalOptions.OnlyUpdateEXE = False Then
+                    System.IO.File.Delete(System.IO.Path.Combine(Application.LocalUserAppDataPath, "setup.exe"))
                 End If
                 Dim Control As Control
 
@@ -88,7 +88,7 @@ Module Module1
                 Form1.lblUpdate.Visible = True
                 Application.DoEvents()
                 If GlobalOptions.OnlyUpdateEXE = False Then
-                    client.DownloadFile(My.Settings.UpdateAddress & "/pc/setup.exe?" & Rnd(), Application.LocalUserAppDataPath & "\setup.exe")
+                    client.DownloadFile(My.Settings.UpdateAddress & "/pc/setup.exe?" & Rnd(), System.IO.Path.Combine(Application.LocalUserAppDataPath, "setup.exe"))
                 Else
                     client.DownloadFile(My.Settings.UpdateAddress & "/pc/TorvaVan.exe?" & Rnd(), Application.LocalUserAppDataPath & "\TorvaVan.ex_")
                 End If

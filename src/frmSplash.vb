@@ -25,7 +25,7 @@ Public Class frmSplash
             System.IO.File.Move(exe, exe & ".old")
             System.IO.File.Move(Application.LocalUserAppDataPath & "\TorvaVan.ex_", exe)
         Else
-            Process.Start(Application.LocalUserAppDataPath & "\setup.exe")
+            Process.Start(System.IO.Path.Combine(Application.LocalUserAppDataPath, "setup.exe"))
         End If
         End
     End Sub

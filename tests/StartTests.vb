@@ -65,10 +65,10 @@ Public Class StartTests
 
     <Fact>
     Public Sub OtherVersionDownloadsSetupAndOffersRunUpdate()
-        IO.File.Delete(Application.LocalUserAppDataPath & "\setup.exe")
+        IO.File.Delete(IO.Path.Combine(Application.LocalUserAppDataPath, "setup.exe"))
         Dim splash As frmSplash = RunMain("9.9.9.9", Function() Application.OpenForms.OfType(Of frmSplash).Any(Function(f) f.cmdUpdate.Visible))
         Assert.Same(sharedWindow, MainForm)
-        Assert.Equal("setup", IO.File.ReadAllText(Application.LocalUserAppDataPath & "\setup.exe"))
+        Assert.Equal("setup", IO.File.ReadAllText(IO.Path.Combine(Application.LocalUserAppDataPath, "setup.exe")))
         Assert.StartsWith("Please click 'Run Update'", splash.lblUpdate.Text)
     End Sub
 

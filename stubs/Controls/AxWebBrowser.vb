@@ -12,6 +12,10 @@ Namespace AxSHDocVw
 
         Public OcxState As AxHost.State
 
+        Public Sub New()
+            UseMnemonic = False
+        End Sub
+
         Public Sub Navigate2(ByVal url As Object)
             Text = CStr(url)
         End Sub
