@@ -67,6 +67,7 @@ Module Module1
                 fs = Nothing
             End If
         Catch ex As Exception
+            If fs IsNot Nothing Then fs.Close()
         End Try
 
         Try

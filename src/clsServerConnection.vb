@@ -16,7 +16,7 @@ Public Class clsServerConnection
     Public running As Boolean
     Public IncomingStatusMessage As String
 
-    Private SendQueue As New ArrayList
+    Private SendQueue As ArrayList = ArrayList.Synchronized(New ArrayList) 'Filled by any thread, emptied by the send thread
 
     Private Structure CommunicationQueueItem
         Dim Line As String
@@ -46,11 +46,13 @@ Public Class clsServerConnection
 
 
         tcpConnection.Blocking = True
-        While running
+        While running And Thread.CurrentThread Is ReceiveThread 'A thread that a new logon replaced stops
             Try
                 Dim ServerResponse As String = ReadLine()
 
                 Debug.WriteLine(ServerResponse)
+                'The response is shown on the window's own thread
+                MainForm.Invoke(Sub()
                 tmpArr = Split(ServerResponse, "|")
                 Select Case Int("0" & tmpArr(0))
                     Case _CommsEnum.Quit 'Disconnected from server
@@ -377,6 +379,7 @@ Public Class clsServerConnection
                 End Select
                 MainForm.tmrLongWait.Enabled = False
                 MainForm.statProgramStatus.Text = "Done"
+                                End Sub)
             Catch ex As Exception
                 SendEmail("reports@sms-service.example", "reports@sms-service.example", "Desktop Messenger Error", ex.ToString, False)
                 MsgBox(ex.ToString)
@@ -385,13 +388,13 @@ Public Class clsServerConnection
     End Sub
 
     Public Function ReadLine() As String
-        MainForm.tmrPing.Enabled = False
+        MainForm.Invoke(Sub() MainForm.tmrPing.Enabled = False)
         Dim PacketSize As Integer
         Dim TotalReceived As Integer
         Dim buffer As Byte()
         Dim rcvSize As Integer
         Dim Data As String = ""
-        Dim Result As String
+        Dim Result As String = ""
         tcpConnection.Blocking = True 'This allows the socket to block until data is received.
 
         buffer = New Byte(5) {}
@@ -402,6 +405,9 @@ Public Class clsServerConnection
             ReDim databuffer2(-1)
 
             rcvSize = tcpConnection.Receive(buffer, 6, SocketFlags.Partial) 'This Recieves the Data packet size
+            Do While rcvSize < 6 AndAlso tcpConnection.Receive(buffer, rcvSize, 1, SocketFlags.Partial) = 1 'The rest of a size split across packets
+                rcvSize += 1
+            Loop
 
             Dim tTe As Object
 
@@ -412,6 +418,9 @@ Public Class clsServerConnection
             End Try
 
             rcvSize = tcpConnection.Receive(buffer, 6, SocketFlags.Partial)
+            Do While rcvSize < 6 AndAlso tcpConnection.Receive(buffer, rcvSize, 1, SocketFlags.Partial) = 1
+                rcvSize += 1
+            Loop
 
             Dim TotalInBytes As Integer
 
@@ -424,7 +433,7 @@ Public Class clsServerConnection
 
             Dim tryCount As Integer = 0
             While PacketSize <> databuffer2.Length
-                ReDim databuffer(Minimum(PacketSize - databuffer2.Length, tcpConnection.Available - 1)) 'Set the buffer length to that of the data packet
+                ReDim databuffer(Minimum(PacketSize - databuffer2.Length, Max(tcpConnection.Available, 1) - 1)) 'Set the buffer length to that of the data packet, at least one byte to wait for
 
                 If UBound(databuffer2) + UBound(databuffer) + 1 = PacketSize Then
                     ReDim databuffer(UBound(databuffer) - 1)
@@ -432,7 +441,7 @@ Public Class clsServerConnection
                 'This checks if there is only 1 another byte coming (which is the end of line marker)
 
 
-                tcpConnection.Receive(databuffer, databuffer.Length, SocketFlags.Partial) 'Receive the data
+                If tcpConnection.Receive(databuffer, databuffer.Length, SocketFlags.Partial) = 0 Then Throw New SocketException(1) 'Receive the data; none means the server closed the connection
 
                 ReDim Preserve databuffer2(UBound(databuffer2) + UBound(databuffer) + 1)
                 Array.Copy(databuffer, 0, databuffer2, UBound(databuffer2) - UBound(databuffer), databuffer.Length)
@@ -444,7 +453,7 @@ Public Class clsServerConnection
 
             Data = System.Text.Encoding.UTF7.GetString(databuffer2, 0, databuffer2.Length)
 
-            MainForm.LongWaitForm.Hide()
+            MainForm.Invoke(Sub() MainForm.LongWaitForm.Hide())
 
             If PacketSize = 32 And TotalInBytes = 16 And Len(Data) >= 24 Then
                 Result = ""
@@ -454,15 +463,15 @@ Public Class clsServerConnection
 
         Catch ex As SocketException
             tcpConnection.Close()
-            Logon(MobileNumber, Password, False)
+            MainForm.Invoke(Sub() Logon(MobileNumber, Password, False))
 
         Catch ex As Exception
             LogOff()
             MsgBox(ex.ToString)
         End Try
-        MainForm.statProgramStatus.Text = "Done."
-        MainForm.Cursor = Cursors.Arrow
-        Return Data
+        MainForm.Invoke(Sub() MainForm.statProgramStatus.Text = "Done.")
+        MainForm.Invoke(Sub() MainForm.Cursor = Cursors.Arrow)
+        Return Result
     End Function
 
     Public Function SendLine(ByVal line As String, Optional ByVal fromLogon As Boolean = False) As Boolean
@@ -476,11 +485,11 @@ Public Class clsServerConnection
     End Function
 
     Private Sub SendThreadLoop()
-        While running
-            While SendQueue.Count <> 0 And running
-
-                InternalSendLine(SendQueue(0).Line, SendQueue(0).fromLogon)
+        While running And Thread.CurrentThread Is SendThread 'A thread that a new logon replaced stops
+            While SendQueue.Count <> 0 And running And Thread.CurrentThread Is SendThread
+                Dim item As CommunicationQueueItem = SendQueue(0) 'Taken off before sending, so that a new send thread does not send it too
                 SendQueue.RemoveAt(0)
+                InternalSendLine(item.Line, item.fromLogon)
             End While
 
             SendWaiter.Reset()
@@ -490,7 +499,7 @@ Public Class clsServerConnection
 
     Private Function InternalSendLine(ByVal line As String, Optional ByVal fromLogon As Boolean = False) As Boolean
         'Sends a standard message to the server
-        MainForm.tmrPing.Enabled = False
+        MainForm.BeginInvoke(Sub() MainForm.tmrPing.Enabled = False)
 
         IncomingStatusMessage = ""
         Dim Sent As Byte()
@@ -508,22 +517,25 @@ Public Class clsServerConnection
         Catch ex As SocketException
             If fromLogon = False Then
                 tcpConnection.Close()
-                If Logon(MobileNumber, Password, False) = False Then
+                If MainForm.Invoke(Function() Logon(MobileNumber, Password, False)) = False Then
                     LogOff()
 
                     InternalSendLine = False
+                Else
+                    SendLine(line) 'Sent again once logged in again
                 End If
             End If
 
         Catch ex As Exception
             If fromLogon = False Then
-                If Logon(MobileNumber, Password, False) = False Then
+                tcpConnection.Close()
+                If MainForm.Invoke(Function() Logon(MobileNumber, Password, False)) = False Then
                     LogOff()
                     InternalSendLine = False
                 End If
             End If
         End Try
-        MainForm.tmrPing.Enabled = True
+        MainForm.BeginInvoke(Sub() MainForm.tmrPing.Enabled = True)
     End Function
 
     Public Function Logon(ByVal _Username As String, ByVal _Password As String, ByVal _RememberLogin As Boolean) As Boolean
@@ -624,7 +636,7 @@ Public Class clsServerConnection
                     End If
 
                 Catch ex As Exception
-
+                    If y IsNot Nothing Then y.Close()
                 End Try
 
                 MainForm.lblCreditLeft.Text = "Account Credit: " & ChrW(163) & Format(Val(Split(ServerResponse, "|")(2)), "0.00")

@@ -23,10 +23,6 @@ Partial Public Class frmMain
 
 
 
-        ' Ignore: Cross-thread operation not valid: Control 'pnlSendingMessage' accessed from a thread other than the thread it was created on.
-        'Purpose: Ignore errors
-        Control.CheckForIllegalCrossThreadCalls = False
-
         tsIncomingSMS.Visible = True
 
         'Set up ProgressStatus

@@ -327,7 +327,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub bgShowIncomingMessageNotice_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bgShowIncomingMessageNotice.DoWork
-        sysTrayIcon.ShowBalloonTip(5000, "TorvaVan", "A new SMS has arrived.", ToolTipIcon.Info)
+        Invoke(Sub() sysTrayIcon.ShowBalloonTip(5000, "TorvaVan", "A new SMS has arrived.", ToolTipIcon.Info)) 'The tray icon belongs to the window's thread
     End Sub
 
     Private Sub mnuAddCredit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuAddCredit.Click, cmdAddCredit.LinkClicked

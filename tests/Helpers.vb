@@ -17,6 +17,8 @@ Public Module Helpers
             Global.TorvaVan.My.MySettings.Default("ServerAddress") = "127.0.0.1"
             Global.TorvaVan.My.MySettings.Default("SMTPServer") = "127.0.0.1"
             MainForm = New frmMain
+            ' A control used from a thread other than the window's throws, as when debugging on Windows.
+            Control.CheckForIllegalCrossThreadCalls = True
             MainForm.Show()
             Dim watcher As New System.Windows.Forms.Timer With {.Interval = 100}
             AddHandler watcher.Tick, AddressOf AnswerDialogs

@@ -43,8 +43,11 @@ Public Class OdbcTests
     Public Sub SavedPhonebookIsListedAndItsContactsCanBeSentTo()
         Dim form As frmMain = LoggedIn()
         MakeDataSource()
+        form.lstPhoneBookGroups.Items.Clear()
         form.mnuSendSMS.PerformClick()
-
+        WaitForAnswer(Function() form.lstPhoneBookGroups.Items.Count > 0, "the phonebooks")
+        ' Only the list that saving the phonebooks asks for fills it again.
+        form.lstPhoneBookGroups.Items.Clear()
         Define(form, "SELECT fullname, mobile FROM people ORDER BY fullname", "SELECT nothing FROM nowhere")
         WaitForAnswer(Function() form.lstPhoneBookGroups.Items.Contains("Club1 {ODBC}"), "the ODBC phonebooks in the list")
         Assert.True(IO.File.Exists(Application.LocalUserAppDataPath & "\odbc001.xml"))
