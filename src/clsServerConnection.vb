@@ -469,8 +469,10 @@ Public Class clsServerConnection
             LogOff()
             MsgBox(ex.ToString)
         End Try
-        MainForm.Invoke(Sub() MainForm.statProgramStatus.Text = "Done.")
-        MainForm.Invoke(Sub() MainForm.Cursor = Cursors.Arrow)
+        MainForm.Invoke(Sub()
+                            MainForm.statProgramStatus.Text = "Done."
+                            MainForm.Cursor = Cursors.Arrow
+                        End Sub)
         Return Result
     End Function
 
