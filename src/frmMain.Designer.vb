@@ -1,9 +1,6 @@
 Imports System.Threading
-Imports WindowsApplication1.InstantMessage
 Imports Microsoft.Win32
-Imports WindowsApplication1.frmMessage
 Imports System.Runtime.InteropServices
-Imports WindowsApplication1.form1
 
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form

@@ -3,14 +3,8 @@ Option Explicit On
 
 
 Imports System.Data.OleDb
-Imports C1.Win.C1FlexGrid.Util
-Imports CSVLibrary
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
-
-#Region " Windows Form Designer generated code "
-
-#End Region
 
     Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         EnableComponents = False

@@ -2,12 +2,10 @@
 Imports System.Text.RegularExpressions
 Imports DevExpress.XtraNavBar
 Imports System.ComponentModel
-Imports Csv
 
 Imports Microsoft.VisualBasic 'Imports the Visual Basic Namespace
 Imports C1.Win.C1FlexGrid
 
-Imports System.Deployment.Application
 
 #End Region
 
