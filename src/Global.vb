@@ -59,7 +59,6 @@ Module Module1
 
         Try
             If System.IO.File.Exists(Application.StartupPath & "\options.xml") Then
-                xs = New XmlSerializer(GetType(clsGlobalOptions))
                 fs = New System.IO.FileStream(Application.StartupPath & "\options.xml", System.IO.FileMode.Open, System.IO.FileAccess.Read)
 
                 GlobalOptions = xs.Deserialize(fs)

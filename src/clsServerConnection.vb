@@ -31,12 +31,9 @@ Public Class clsServerConnection
         Dim x As Integer
         Dim tmpArr As String()
         Dim tmpArr2 As String()
-        Dim tmp3 As String
-        Dim PhonebookAdded As Integer
         Dim NewRow As Row
         Dim SMSDataRow As Row
         Dim Sresult As Integer
-        Dim countPhoneNumbers As Integer
         Dim accept As Integer
         accept = 0
         Dim warned As Boolean = False
@@ -215,7 +212,6 @@ Public Class clsServerConnection
                         '  sent from the server and needs to be processed
                         IncomingStatusMessage = ServerResponse
                         Dim LongWaitItem As Row
-                        Dim ScheduleTime As String
                         Dim DeliveryStatus As String
                         Select Case Int(tmpArr(1))
                             Case _CommsEnum.AddPhoneBookEntry, _CommsEnum.DeletePhoneBookEntry, _CommsEnum.EditPhoneBookEntry
@@ -390,7 +386,6 @@ Public Class clsServerConnection
     Public Function ReadLine() As String
         MainForm.Invoke(Sub() MainForm.tmrPing.Enabled = False)
         Dim PacketSize As Integer
-        Dim TotalReceived As Integer
         Dim buffer As Byte()
         Dim rcvSize As Integer
         Dim Data As String = ""
@@ -408,8 +403,6 @@ Public Class clsServerConnection
             Do While rcvSize < 6 AndAlso tcpConnection.Receive(buffer, rcvSize, 1, SocketFlags.Partial) = 1 'The rest of a size split across packets
                 rcvSize += 1
             Loop
-
-            Dim tTe As Object
 
             Try
                 PacketSize = Int(System.Text.Encoding.UTF7.GetString(buffer)) 'Convert the Data packet size into an int
@@ -431,7 +424,6 @@ Public Class clsServerConnection
                 Throw New SocketException(1)
             End Try
 
-            Dim tryCount As Integer = 0
             While PacketSize <> databuffer2.Length
                 ReDim databuffer(Minimum(PacketSize - databuffer2.Length, Max(tcpConnection.Available, 1) - 1)) 'Set the buffer length to that of the data packet, at least one byte to wait for
 
@@ -447,8 +439,6 @@ Public Class clsServerConnection
                 Array.Copy(databuffer, 0, databuffer2, UBound(databuffer2) - UBound(databuffer), databuffer.Length)
 
                 If PacketSize <> databuffer2.Length Then Thread.Sleep(100)
-
-                tryCount += 1
             End While
 
             Data = System.Text.Encoding.UTF7.GetString(databuffer2, 0, databuffer2.Length)
@@ -504,16 +494,11 @@ Public Class clsServerConnection
         MainForm.BeginInvoke(Sub() MainForm.tmrPing.Enabled = False)
 
         IncomingStatusMessage = ""
-        Dim Sent As Byte()
-
-        Sent = Encoding.ASCII.GetBytes(line & Chr(2))
         Dim rawBytes As Byte()
-        Dim MsgString As String
         Try
-            MsgString = line
-            Dim tmpAc As Byte()
-            tmpAc = Encoding.UTF7.GetBytes(MsgString)
-            rawBytes = Encoding.UTF7.GetBytes(Format$(tmpAc.Length, "000000") & Format$(MsgString.Length, "000000") & MsgString)
+            Dim lineBytes As Byte()
+            lineBytes = Encoding.UTF7.GetBytes(line)
+            rawBytes = Encoding.UTF7.GetBytes(Format$(lineBytes.Length, "000000") & Format$(line.Length, "000000") & line)
             tcpConnection.Send(rawBytes)
             InternalSendLine = True
         Catch ex As SocketException
