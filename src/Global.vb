@@ -48,13 +48,13 @@ Module Module1
     End Enum
 
     Public Sub main()
-        Dim Form1 As frmSplash
+        Dim SplashForm As frmSplash
         Dim fs As System.IO.FileStream
         Dim xs As New XmlSerializer(GetType(clsGlobalOptions))
-        Form1 = New frmSplash
-        Form1.Cursor = Cursors.WaitCursor
-        Form1.Show()
-        Form1.TopMost = True
+        SplashForm = New frmSplash
+        SplashForm.Cursor = Cursors.WaitCursor
+        SplashForm.Show()
+        SplashForm.TopMost = True
         Application.DoEvents() 'Ensures splash form always displays regardless of load time
 
         Try
@@ -79,24 +79,24 @@ Module Module1
                 End If
                 Dim Control As Control
 
-                For Each Control In Form1.Controls
+                For Each Control In SplashForm.Controls
                     If Control.GetType Is GetType(Label) Or Control.GetType Is GetType(PictureBox) Then
                         Control.Visible = False
                     End If
                 Next
-                Form1.lblUpdate.Text = "Downloading Update... Please Wait..."
-                Form1.lblUpdate.Visible = True
+                SplashForm.lblUpdate.Text = "Downloading Update... Please Wait..."
+                SplashForm.lblUpdate.Visible = True
                 Application.DoEvents()
                 If GlobalOptions.OnlyUpdateEXE = False Then
                     client.DownloadFile(My.Settings.UpdateAddress & "/pc/setup.exe?" & Rnd(), System.IO.Path.Combine(Application.LocalUserAppDataPath, "setup.exe"))
                 Else
                     client.DownloadFile(My.Settings.UpdateAddress & "/pc/TorvaVan.exe?" & Rnd(), Application.LocalUserAppDataPath & "\TorvaVan.ex_")
                 End If
-                Form1.Cursor = Cursors.Arrow
-                Form1.lblUpdate.Text = "Please click 'Run Update', and click Next>> for each prompt until the update has completed."
-                Form1.cmdUpdate.Visible = True
-                Form1.cmdCancel.Visible = True
-                Application.Run(Form1)
+                SplashForm.Cursor = Cursors.Arrow
+                SplashForm.lblUpdate.Text = "Please click 'Run Update', and click Next>> for each prompt until the update has completed."
+                SplashForm.cmdUpdate.Visible = True
+                SplashForm.cmdCancel.Visible = True
+                Application.Run(SplashForm)
 
                 Exit Sub
             End If
@@ -110,7 +110,7 @@ Module Module1
         MainForm.Focus()
         Application.DoEvents()  'Ensures main form always shows before splash dissappears
         Threading.Thread.Sleep(500)
-        Form1.Close()
+        SplashForm.Close()
         MainForm.Cursor = Cursors.Arrow
         Application.Run(MainForm)
     End Sub
@@ -155,7 +155,7 @@ Module Module1
         If a > b Then Return a Else Return b
     End Function
 
-    Public Function CheckContents_removed(ByVal text As String, ByVal vtyp As ValueType) As Boolean
+    Public Function CheckContents(ByVal text As String, ByVal vtyp As ValueType) As Boolean
         Dim intCounter As Integer
 
         For intCounter = 1 To Len(text)

@@ -33,7 +33,7 @@ Public Class clsServerConnection
         Dim tmpArr2 As String()
         Dim NewRow As Row
         Dim SMSDataRow As Row
-        Dim Sresult As Integer
+        Dim GroupIndex As Integer
         Dim accept As Integer
         accept = 0
         Dim warned As Boolean = False
@@ -211,7 +211,7 @@ Public Class clsServerConnection
                         '[IncomingStatusMessage] and is called by other sub's like [SendSMS] when data is
                         '  sent from the server and needs to be processed
                         IncomingStatusMessage = ServerResponse
-                        Dim LongWaitItem As Row
+                        Dim NewSMSRow As Row
                         Dim DeliveryStatus As String
                         Select Case Int(tmpArr(1))
                             Case _CommsEnum.AddPhoneBookEntry, _CommsEnum.DeletePhoneBookEntry, _CommsEnum.EditPhoneBookEntry
@@ -230,10 +230,10 @@ Public Class clsServerConnection
                                 End If
                             Case _CommsEnum.AddPhoneBookGroup
                                 If Int(tmpArr(2)) = _CommsEnum.Success Then
-                                    Sresult = MainForm.pbfPhoneBookGroup.Items.Add(tmpArr(3))
-                                    ReDim Preserve MainForm.pbfPhoneBookGroupIDs(Sresult)
-                                    MainForm.pbfPhoneBookGroupIDs(Sresult) = tmpArr(4)
-                                    MainForm.pbfPhoneBookGroup.SelectedIndex = Sresult
+                                    GroupIndex = MainForm.pbfPhoneBookGroup.Items.Add(tmpArr(3))
+                                    ReDim Preserve MainForm.pbfPhoneBookGroupIDs(GroupIndex)
+                                    MainForm.pbfPhoneBookGroupIDs(GroupIndex) = tmpArr(4)
+                                    MainForm.pbfPhoneBookGroup.SelectedIndex = GroupIndex
                                 Else
                                     MsgBox("Update Failed. Please try restarting the LanteNor program. If you continue receiving this message, please contact LanteNor Support.")
                                     MainForm.statProgramStatus.Text = "Update Failed"
@@ -249,22 +249,22 @@ Public Class clsServerConnection
                             Case _CommsEnum.IncomingSMSListShort 'Filtered list of incoming messages
                                 MainForm.statProgramStatus.Text = "Processing Data..."
                                 tmpArr2 = Split(tmpArr(2), ";")
-                                LongWaitItem = MainForm.lstIncomingSMS.Rows.Insert(1) 'Add New row to table
-                                LongWaitItem.UserData = tmpArr2(0)
+                                NewSMSRow = MainForm.lstIncomingSMS.Rows.Insert(1) 'Add New row to table
+                                NewSMSRow.UserData = tmpArr2(0)
                                 If Not tmpArr2(2) = "" Then
-                                    LongWaitItem.Item(1) = tmpArr2(2) & " <" & tmpArr2(1) & ">"
+                                    NewSMSRow.Item(1) = tmpArr2(2) & " <" & tmpArr2(1) & ">"
                                 Else
-                                    LongWaitItem.Item(1) = tmpArr2(1)
+                                    NewSMSRow.Item(1) = tmpArr2(1)
                                 End If
 
-                                LongWaitItem.Item(3) = Format(DateAdd(DateInterval.Minute, -TimeDifferenceInMinutes, CDate(tmpArr2(5))), "dd/MM/yyyy HH:mm")
-                                LongWaitItem.Item(2) = tmpArr2(3)
+                                NewSMSRow.Item(3) = Format(DateAdd(DateInterval.Minute, -TimeDifferenceInMinutes, CDate(tmpArr2(5))), "dd/MM/yyyy HH:mm")
+                                NewSMSRow.Item(2) = tmpArr2(3)
                                 Select Case tmpArr2(4)
                                     Case 0 'Cancelled Status
                                     Case 1 'Pending Status
-                                        LongWaitItem.Style = MainForm.lstIncomingSMS.Styles.Frozen
+                                        NewSMSRow.Style = MainForm.lstIncomingSMS.Styles.Frozen
                                     Case 2 'Sent Status
-                                        LongWaitItem.Style = MainForm.lstIncomingSMS.Styles.Normal
+                                        NewSMSRow.Style = MainForm.lstIncomingSMS.Styles.Normal
                                     Case 4 'Delivered Status
                                     Case 5 'Failed Status
                                 End Select
@@ -587,43 +587,43 @@ Public Class clsServerConnection
                 ReceiveThread.Start()
 
 
-                Dim x As XmlSerializer
+                Dim xs As XmlSerializer
 
-                Dim b As clsLoginInfo
-                Dim y As FileStream
-                x = New XmlSerializer(GetType(clsLoginInfo))
-                b = New clsLoginInfo
+                Dim info As clsLoginInfo
+                Dim fs As FileStream
+                xs = New XmlSerializer(GetType(clsLoginInfo))
+                info = New clsLoginInfo
 
                 If _RememberLogin Then
-                    b.MobileNumber = _Username
-                    b.Password = _Password
-                    y = New FileStream(Application.LocalUserAppDataPath & "\options1.xml", FileMode.Create, FileAccess.Write)
-                    x.Serialize(y, b)
-                    y.Close()
-                    y = Nothing
+                    info.MobileNumber = _Username
+                    info.Password = _Password
+                    fs = New FileStream(Application.LocalUserAppDataPath & "\options1.xml", FileMode.Create, FileAccess.Write)
+                    xs.Serialize(fs, info)
+                    fs.Close()
+                    fs = Nothing
                 End If
 
                 ODBCPhonebookArray.ODBCPhonebookArray = New clsODBCPhonebook(-1) {}
                 If System.IO.File.Exists(Application.LocalUserAppDataPath & "\odbc" & Right(MobileNumber, 3) & ".xml") Then
-                    x = New XmlSerializer(GetType(xmlODBCPhonebook))
-                    y = New FileStream(Application.LocalUserAppDataPath & "\odbc" & Right(MobileNumber, 3) & ".xml", FileMode.Open, FileAccess.Read)
-                    ODBCPhonebookArray = x.Deserialize(y)
-                    y.Close()
-                    y = Nothing
+                    xs = New XmlSerializer(GetType(xmlODBCPhonebook))
+                    fs = New FileStream(Application.LocalUserAppDataPath & "\odbc" & Right(MobileNumber, 3) & ".xml", FileMode.Open, FileAccess.Read)
+                    ODBCPhonebookArray = xs.Deserialize(fs)
+                    fs.Close()
+                    fs = Nothing
                 End If
                 Try
                     If System.IO.File.Exists(Application.LocalUserAppDataPath & "\options" & Right(MobileNumber, 3) & ".xml") Then
-                        x = New XmlSerializer(GetType(clsOptions))
-                        y = New FileStream(Application.LocalUserAppDataPath & "\options" & Right(MobileNumber, 3) & ".xml", FileMode.Open, FileAccess.Read)
+                        xs = New XmlSerializer(GetType(clsOptions))
+                        fs = New FileStream(Application.LocalUserAppDataPath & "\options" & Right(MobileNumber, 3) & ".xml", FileMode.Open, FileAccess.Read)
 
-                        Options = x.Deserialize(y)
+                        Options = xs.Deserialize(fs)
 
-                        y.Close()
-                        y = Nothing
+                        fs.Close()
+                        fs = Nothing
                     End If
 
                 Catch ex As Exception
-                    If y IsNot Nothing Then y.Close()
+                    If fs IsNot Nothing Then fs.Close()
                 End Try
 
                 MainForm.lblCreditLeft.Text = "Account Credit: " & ChrW(163) & Format(Val(Split(ServerResponse, "|")(2)), "0.00")

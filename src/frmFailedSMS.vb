@@ -37,43 +37,43 @@ Public Class frmFailedSMS
     Private Sub cmdResendSMS_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdResendSMS.Click
         ' The round trip through the format string drops the seconds; the time is shifted by
         ' TimeDifferenceInMinutes.
-        Dim KWArrivalDate As Date = Format(DateAdd(DateInterval.Minute, TimeDifferenceInMinutes, Now), "yyyy-MMM-dd HH:mm")
-        Dim KWArrivalDateString As String = ""
+        Dim ArrivalDate As Date = Format(DateAdd(DateInterval.Minute, TimeDifferenceInMinutes, Now), "yyyy-MMM-dd HH:mm")
+        Dim ArrivalDateString As String = ""
         ' Builds year-Mon-day HH:mm with English month names whatever the culture, and an unpadded
         ' day; 9:05 gives "09:05".
-        KWArrivalDateString = Year(KWArrivalDate) & "-"
-        Select Case Month(KWArrivalDate)
+        ArrivalDateString = Year(ArrivalDate) & "-"
+        Select Case Month(ArrivalDate)
             Case 1
-                KWArrivalDateString = KWArrivalDateString & "Jan-"
+                ArrivalDateString = ArrivalDateString & "Jan-"
             Case 2
-                KWArrivalDateString = KWArrivalDateString & "Feb-"
+                ArrivalDateString = ArrivalDateString & "Feb-"
             Case 3
-                KWArrivalDateString = KWArrivalDateString & "Mar-"
+                ArrivalDateString = ArrivalDateString & "Mar-"
             Case 4
-                KWArrivalDateString = KWArrivalDateString & "Apr-"
+                ArrivalDateString = ArrivalDateString & "Apr-"
             Case 5
-                KWArrivalDateString = KWArrivalDateString & "May-"
+                ArrivalDateString = ArrivalDateString & "May-"
             Case 6
-                KWArrivalDateString = KWArrivalDateString & "Jun-"
+                ArrivalDateString = ArrivalDateString & "Jun-"
             Case 7
-                KWArrivalDateString = KWArrivalDateString & "Jul-"
+                ArrivalDateString = ArrivalDateString & "Jul-"
             Case 8
-                KWArrivalDateString = KWArrivalDateString & "Aug-"
+                ArrivalDateString = ArrivalDateString & "Aug-"
             Case 9
-                KWArrivalDateString = KWArrivalDateString & "Sep-"
+                ArrivalDateString = ArrivalDateString & "Sep-"
             Case 10
-                KWArrivalDateString = KWArrivalDateString & "Oct-"
+                ArrivalDateString = ArrivalDateString & "Oct-"
             Case 11
-                KWArrivalDateString = KWArrivalDateString & "Nov-"
+                ArrivalDateString = ArrivalDateString & "Nov-"
             Case 12
-                KWArrivalDateString = KWArrivalDateString & "Dec-"
+                ArrivalDateString = ArrivalDateString & "Dec-"
         End Select
-        KWArrivalDateString = KWArrivalDateString & KWArrivalDate.Day & " " & Format(Hour(KWArrivalDate), "00") & ":" & Format(Minute(KWArrivalDate), "00")
+        ArrivalDateString = ArrivalDateString & ArrivalDate.Day & " " & Format(Hour(ArrivalDate), "00") & ":" & Format(Minute(ArrivalDate), "00")
 
         ' Fields go in this order: command, body, sender, arrival time, recipient, with a trailing
         ' "|".
         ServerConnection.SendLine(CommsEnum(_CommsEnum.SendSMS) & "|" & txtMessageBody.Text & "|" & txtSenderID.Text & "|" & _
-                                  KWArrivalDateString & "|" & txtRecipientNumber.Text & "|", False)
+                                  ArrivalDateString & "|" & txtRecipientNumber.Text & "|", False)
 
         lstFailedSMSs.RemoveItem(lstFailedSMSs.Row)
         txtMessageBody.Text = ""
