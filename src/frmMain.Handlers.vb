@@ -348,9 +348,9 @@ Partial Public Class frmMain
         odbc.ShowDialog(Me)
     End Sub
 
-    ' Lists the contacts of ODBC phonebook x as unticked recipients, as server entries are.
-    Private Sub ReadODBCPhonebook(ByVal x As Integer)
-        Dim book As clsODBCPhonebook = ODBCPhonebookArray.ODBCPhonebookArray(x)
+    ' Lists the contacts of the ODBC phonebook at index as unticked recipients, as server entries are.
+    Private Sub ReadODBCPhonebook(ByVal index As Integer)
+        Dim book As clsODBCPhonebook = ODBCPhonebookArray.ODBCPhonebookArray(index)
         Dim connection As IDbConnection
         lstContacts2.Rows.Count = 1
         If book.intConnType = clsODBCPhonebook.enumConnType.AccessFile Then
