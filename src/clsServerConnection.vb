@@ -443,7 +443,10 @@ Public Class clsServerConnection
 
             Data = System.Text.Encoding.UTF7.GetString(databuffer2, 0, databuffer2.Length)
 
-            MainForm.Invoke(Sub() MainForm.LongWaitForm.Hide())
+            MainForm.Invoke(Sub()
+                                MainForm.tmrLongWait.Enabled = False ' the answer is here, so the wait is over
+                                MainForm.LongWaitForm.Hide()
+                            End Sub)
 
             If PacketSize = 32 And TotalInBytes = 16 And Len(Data) >= 24 Then
                 Result = ""

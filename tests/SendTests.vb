@@ -73,6 +73,31 @@ Public Class SendTests
     End Sub
 
     <Fact>
+    Public Sub QuestionOnLastTimesFailedEntriesStaysUncoveredAndYesHidesThem()
+        Dim form As frmMain = LoggedIn()
+        Dim g As Group = NewGroup(New Entry With {.Name = "Jo", .Number = "12345", .Personalisation = "", .Failed = True}, New Entry With {.Name = "Kit", .Number = "07700900902", .Personalisation = ""})
+        form.mnuSendSMS.PerformClick()
+        WaitForAnswer(Function() form.lstPhoneBookGroups.Items.Contains(g.Name), "groups")
+        ' The question is left open past the wait notice's two seconds, then answered Yes.
+        Dim until As Date = Now.AddSeconds(2.5)
+        Dim noticeShown As Boolean
+        Dim yesLater As Action(Of Form) = Nothing
+        yesLater = Sub(f)
+                       If Now < until Then
+                           Answer(yesLater)
+                       Else
+                           noticeShown = form.LongWaitForm.Visible
+                           Click("Yes")(f)
+                       End If
+                   End Sub
+        Answer(yesLater)
+        form.lstPhoneBookGroups.SelectedIndex = form.lstPhoneBookGroups.Items.IndexOf(g.Name)
+        WaitForAnswer(Function() form.lstContacts2.Rows.Count = 2, "recipients")
+        Assert.False(noticeShown)
+        Assert.Equal("Kit", form.lstContacts2(1, 1))
+    End Sub
+
+    <Fact>
     Public Sub OverLongMessageWithoutConcatIsRefused()
         Dim form As frmMain = SendPage("Ida", "07700900901")
         form.txtMessage.Text = New String("x"c, 161)
