@@ -3,14 +3,19 @@ Public Class SendTests
     ' A new group of these entries (name, number) on the server, chosen on the Send SMS page.
     Private Function SendPage(ByVal ParamArray entries As String()) As frmMain
         Dim form As frmMain = LoggedIn()
-        Dim g As Group = NewGroup(Enumerable.Range(0, entries.Length \ 2).Select(Function(i) New Entry With {.Name = entries(2 * i), .Number = entries(2 * i + 1), .Personalisation = ""}).ToArray())
-        form.mnuSendSMS.PerformClick()
-        WaitForAnswer(Function() form.lstPhoneBookGroups.Items.Contains(g.Name), "groups")
-        form.lstPhoneBookGroups.SelectedIndex = form.lstPhoneBookGroups.Items.IndexOf(g.Name)
+        PickNewGroup(form, Enumerable.Range(0, entries.Length \ 2).Select(Function(i) New Entry With {.Name = entries(2 * i), .Number = entries(2 * i + 1), .Personalisation = ""}).ToArray())
         WaitForAnswer(Function() form.lstContacts2.Rows.Count = 1 + entries.Length \ 2, "recipients")
         form.dattimSendAfter.Value = Now
         Return form
     End Function
+
+    ' Picks a new group of these entries on the server on the Send SMS page.
+    Private Sub PickNewGroup(ByVal form As frmMain, ByVal entries As Entry())
+        Dim g As Group = NewGroup(entries)
+        form.mnuSendSMS.PerformClick()
+        WaitForAnswer(Function() form.lstPhoneBookGroups.Items.Contains(g.Name), "groups")
+        form.lstPhoneBookGroups.SelectedIndex = form.lstPhoneBookGroups.Items.IndexOf(g.Name)
+    End Sub
 
     <Fact>
     Public Sub PersonalisedMessageReachesServerOnceForEachTickedEntry()
@@ -75,14 +80,12 @@ Public Class SendTests
     <Fact>
     Public Sub QuestionOnLastTimesFailedEntriesStaysUncoveredAndYesHidesThem()
         Dim form As frmMain = LoggedIn()
-        Dim g As Group = NewGroup(New Entry With {.Name = "Jo", .Number = "12345", .Personalisation = "", .Failed = True}, New Entry With {.Name = "Kit", .Number = "07700900902", .Personalisation = ""})
-        form.mnuSendSMS.PerformClick()
-        WaitForAnswer(Function() form.lstPhoneBookGroups.Items.Contains(g.Name), "groups")
-        ' The question is left open past the wait notice's two seconds, then answered Yes.
-        Dim until As Date = Now.AddSeconds(2.5)
+        ' The question is left open 2.5 s from when it opens, past the wait notice's two seconds, then answered Yes.
+        Dim until As Date
         Dim noticeShown As Boolean
         Dim yesLater As Action(Of Form) = Nothing
         yesLater = Sub(f)
+                       If until = Date.MinValue Then until = Now.AddSeconds(2.5)
                        If Now < until Then
                            Answer(yesLater)
                        Else
@@ -91,7 +94,7 @@ Public Class SendTests
                        End If
                    End Sub
         Answer(yesLater)
-        form.lstPhoneBookGroups.SelectedIndex = form.lstPhoneBookGroups.Items.IndexOf(g.Name)
+        PickNewGroup(form, {New Entry With {.Name = "Jo", .Number = "12345", .Personalisation = "", .Failed = True}, New Entry With {.Name = "Kit", .Number = "07700900902", .Personalisation = ""}})
         WaitForAnswer(Function() form.lstContacts2.Rows.Count = 2, "recipients")
         Assert.False(noticeShown)
         Assert.Equal("Kit", form.lstContacts2(1, 1))
